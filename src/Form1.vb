@@ -120,7 +120,7 @@ Public Class Form1
 
     Private Sub dodajrekord(tresc As String, parametry As SqliteParameter())
         Using cmd As New SqliteCommand(tresc, con)
-            cmd.Parameters.AddRange(parametry)
+            cmd.Parameters.AddRange(DirectCast(parametry, Array))
             cmd.ExecuteNonQuery()
 
         End Using
@@ -173,7 +173,7 @@ Public Class Form1
 
 
             Using cmd As New SqliteCommand(tresc, con)
-                cmd.Parameters.AddRange(parametry)
+                cmd.Parameters.AddRange(DirectCast(parametry, Array))
 
                 ' Wykonanie zapytania i pobranie wyników
                 Dim reader As SqliteDataReader = cmd.ExecuteReader()

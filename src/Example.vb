@@ -1,0 +1,2 @@
+Public Class Example
+End Class
