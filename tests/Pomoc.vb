@@ -1,0 +1,59 @@
+Imports System.IO
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program started as Sub Main starts it, in a new empty working folder, with what the
+''' WebView2 stand-in prints (the page's side) caught in strona.
+''' </summary>
+Module Pomoc
+
+    Public strona As StringWriter
+
+    Function Uruchom(Optional folder As String = Nothing, Optional dialog As Action(Of Form) = Nothing) As List(Of String)
+        If f1 IsNot Nothing Then f1.Dispose()
+        Environment.CurrentDirectory = If(folder, Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName)
+        strona = New StringWriter()
+        Console.SetOut(strona)
+        f1 = New Form1()
+        Dim komunikaty = Okna(Sub() f1.Show(), dialog)
+        Czekaj(Function() strona.ToString().Contains("director="))
+        Return komunikaty
+    End Function
+
+    ''' <summary>
+    ''' Runs dzialanie while a timer closes each message box that opens and hands each other new
+    ''' window to dialog, outside the timer's tick so that it may open modal windows itself.
+    ''' Returns the texts of the closed boxes.
+    ''' </summary>
+    Function Okna(dzialanie As Action, Optional dialog As Action(Of Form) = Nothing) As List(Of String)
+        Dim teksty As New List(Of String)
+        Dim widziane As New HashSet(Of Form)
+        Using zegar As New Timer With {.Interval = 50}
+            AddHandler zegar.Tick, Sub()
+                                       For Each okno In Application.OpenForms.Cast(Of Form)().ToList()
+                                           If okno Is f1 OrElse Not widziane.Add(okno) Then Continue For
+                                           If okno.GetType().Name.Contains("MessageBox") Then
+                                               teksty.Add(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno))
+                                               okno.Close()
+                                           ElseIf dialog IsNot Nothing Then
+                                               okno.BeginInvoke(dialog, okno)
+                                           End If
+                                       Next
+                                   End Sub
+            zegar.Start()
+            dzialanie()
+        End Using
+        Return teksty
+    End Function
+
+    Sub Czekaj(warunek As Func(Of Boolean), Optional sekundy As Integer = 10)
+        Dim koniec = DateTime.Now.AddSeconds(sekundy)
+        Do Until warunek() OrElse DateTime.Now > koniec
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+End Module
