@@ -492,6 +492,7 @@ Public Class Form1
             AddHandler obs.Disconnected, AddressOf obsrozlacz
             AddHandler obs.CurrentPreviewSceneChanged, AddressOf obsscenechange2
             AddHandler obs.CurrentProgramSceneChanged, AddressOf obsscenechange3
+            AddHandler obs.StudioModeStateChanged, AddressOf obsstudiomode
 
             obs.ConnectAsync("ws://" & TextBox2.Text, "")
 

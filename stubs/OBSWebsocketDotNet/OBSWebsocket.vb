@@ -38,6 +38,7 @@ Public Class OBSWebsocket
     End Sub
 
     Public Sub Disconnect()
+        m_connected = False
         Try
             gniazdo.CloseOutputAsync(WebSocketCloseStatus.NormalClosure, "", CancellationToken.None).Wait(1000)
         Catch ex As Exception
