@@ -48,6 +48,18 @@ Module Pomoc
         Return teksty
     End Function
 
+    ''' <summary>
+    ''' Starts a stand-in from stubs/ under Mono with its standard input open for commands, and
+    ''' returns once it listens.
+    ''' </summary>
+    Function Zastepca(program As String, argumenty As String) As Process
+        Dim proces = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """ " & argumenty) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        proces.StandardInput.AutoFlush = True
+        proces.StandardOutput.ReadLine()
+        Threading.Tasks.Task.Run(Function() proces.StandardOutput.ReadToEnd())
+        Return proces
+    End Function
+
     Sub Czekaj(warunek As Func(Of Boolean), Optional sekundy As Integer = 10)
         Dim koniec = DateTime.Now.AddSeconds(sekundy)
         Do Until warunek() OrElse DateTime.Now > koniec
