@@ -322,15 +322,11 @@ Public Class Form1
         Console.WriteLine("Data Received:")
         Console.Write(dane)
 
-        ' The end marker is searched in what was buffered before this chunk is appended. A frame
-        ' is therefore parsed on the first DataReceived event after the one that delivered
-        ' "StationStop".
-        If bufor.IndexOf("StationStop") < 0 Then
-            bufor &= dane
-        Else
+        ' The chunk is appended before the end marker is searched, so a frame is parsed in the
+        ' DataReceived event that delivers "StationStop".
+        bufor &= dane
+        If bufor.IndexOf("StationStop") >= 0 Then
             Try
-
-                bufor &= dane
 
                 ' "StationStart" is 12 characters long, so adding 12 puts i1 on the first station
                 ' id. Example: a buffer of "StationStart" + 24 id characters + "StationStop" gives
