@@ -10,9 +10,16 @@ Imports System.Reflection
 Module Pomoc
 
     Public strona As StringWriter
+    Public zastepcaWypisal As Text.StringBuilder
 
     Function Uruchom(Optional folder As String = Nothing, Optional dialog As Action(Of Form) = Nothing) As List(Of String)
-        If f1 IsNot Nothing Then f1.Dispose()
+        If f1 IsNot Nothing Then
+            f1.Dispose()
+            ' The pool is keyed by "Data Source=data.db", so without this a new working folder would
+            ' get the last folder's database.
+            con.Close()
+            Microsoft.Data.Sqlite.SqliteConnection.ClearAllPools()
+        End If
         Environment.CurrentDirectory = If(folder, Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName)
         strona = New StringWriter()
         Console.SetOut(strona)
@@ -38,7 +45,14 @@ Module Pomoc
                                                teksty.Add(okno.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(okno))
                                                okno.Close()
                                            ElseIf dialog IsNot Nothing Then
-                                               okno.BeginInvoke(dialog, okno)
+                                               okno.BeginInvoke(New MethodInvoker(Sub()
+                                                                                      Try
+                                                                                          dialog(okno)
+                                                                                      Catch ex As Exception
+                                                                                          teksty.Add(ex.ToString())
+                                                                                          okno.Dispose()
+                                                                                      End Try
+                                                                                  End Sub))
                                            End If
                                        Next
                                    End Sub
@@ -50,14 +64,26 @@ Module Pomoc
 
     ''' <summary>
     ''' Starts a stand-in from stubs/ under Mono with its standard input open for commands, and
-    ''' returns once it listens.
+    ''' returns once it listens; what it prints is kept in zastepcaWypisal.
     ''' </summary>
     Function Zastepca(program As String, argumenty As String) As Process
         Dim proces = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, program) & """ " & argumenty) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        zastepcaWypisal = New Text.StringBuilder()
+        AddHandler proces.OutputDataReceived, Sub(s, e)
+                                                  SyncLock zastepcaWypisal
+                                                      zastepcaWypisal.AppendLine(e.Data)
+                                                  End SyncLock
+                                              End Sub
+        proces.BeginOutputReadLine()
         proces.StandardInput.AutoFlush = True
-        proces.StandardOutput.ReadLine()
-        Threading.Tasks.Task.Run(Function() proces.StandardOutput.ReadToEnd())
+        Czekaj(Function() Wypisal() <> "")
         Return proces
+    End Function
+
+    Function Wypisal() As String
+        SyncLock zastepcaWypisal
+            Return zastepcaWypisal.ToString()
+        End SyncLock
     End Function
 
     Sub Czekaj(warunek As Func(Of Boolean), Optional sekundy As Integer = 10)
