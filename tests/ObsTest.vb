@@ -21,11 +21,9 @@ Public Class ObsTest
             f1.ComboBox2.SelectedItem = "B"
             f1.Button3.PerformClick()
 
-            For Each krok In {"program B|PGM:KAMERA000001;:x", "preview B|PRV:KAMERA000001;:x", "studio off|PRV:00;:x"}
-                obsStudio.StandardInput.WriteLine(krok.Split("|"c)(0))
-                Czekaj(Function() strona.ToString().Contains(krok.Split("|"c)(1)))
-                Assert.Contains(krok.Split("|"c)(1), strona.ToString())
-            Next
+            Polecenie(obsStudio, "program B", "PGM:KAMERA000001;:x")
+            Polecenie(obsStudio, "preview B", "PRV:KAMERA000001;:x")
+            Polecenie(obsStudio, "studio off", "PRV:00;:x")
 
             f1.TabControl1.SelectedTab = f1.TabPage1
             f1.Button2.PerformClick()

@@ -86,6 +86,15 @@ Module Pomoc
         End SyncLock
     End Function
 
+    ''' <summary>
+    ''' Gives a stand-in one command and waits until the page gets the script part oczekiwane.
+    ''' </summary>
+    Sub Polecenie(zastepca As Process, polecenie As String, oczekiwane As String)
+        zastepca.StandardInput.WriteLine(polecenie)
+        Czekaj(Function() strona.ToString().Contains(oczekiwane))
+        Assert.Contains(oczekiwane, strona.ToString())
+    End Sub
+
     Sub Czekaj(warunek As Func(Of Boolean), Optional sekundy As Integer = 10)
         Dim koniec = DateTime.Now.AddSeconds(sekundy)
         Do Until warunek() OrElse DateTime.Now > koniec

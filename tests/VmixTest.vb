@@ -20,11 +20,9 @@ Public Class VmixTest
                 f1.Button3.PerformClick()
             Next
 
-            For Each krok In {"program 1,2|PGM:KAMERA000001;KAMERA000002;:x", "preview 2|PRV:KAMERA000002;:x", "preview 0|PRV:00;"}
-                vmix.StandardInput.WriteLine(krok.Split("|"c)(0))
-                Czekaj(Function() strona.ToString().Contains(krok.Split("|"c)(1)))
-                Assert.Contains(krok.Split("|"c)(1), strona.ToString())
-            Next
+            Polecenie(vmix, "program 1,2", "PGM:KAMERA000001;KAMERA000002;:x")
+            Polecenie(vmix, "preview 2", "PRV:KAMERA000002;:x")
+            Polecenie(vmix, "preview 0", "PRV:00;")
 
             f1.TabControl1.SelectedTab = f1.TabPage1
             f1.Button4.PerformClick()
