@@ -17,8 +17,8 @@ Public Class AsynchronousClient
     Private maxnrokien As Integer = 0
 
     ''' <summary>
-    ''' Connects, sends TALLY once and starts the reader thread; any failure is swallowed, leaving
-    ''' stream Nothing and the thread unstarted.
+    ''' Connects, sends TALLY once and starts the reader thread; a failure is passed on to the
+    ''' caller.
     ''' </summary>
     Sub New(ByVal adres As String, ByVal port As Integer)
         Try
@@ -32,15 +32,18 @@ Public Class AsynchronousClient
             watek.Start()
         Catch ex As Exception
             ' Typ wyjątku (Nie powiodło się połączenie)
+            Throw
         End Try
     End Sub
 
     Public Sub RefreshTally()
         Try
-            data = System.Text.Encoding.UTF8.GetBytes("TALLY" + vbCrLf)
-            If stream.CanWrite Then
-                stream.Write(data, 0, data.Length)
-            End If
+            SyncLock Me
+                data = System.Text.Encoding.UTF8.GetBytes("TALLY" + vbCrLf)
+                If stream.CanWrite Then
+                    stream.Write(data, 0, data.Length)
+                End If
+            End SyncLock
         Catch e As Exception
             ' Typ wyjątku (Nie powiodło się połączenie)
         End Try
@@ -53,12 +56,11 @@ Public Class AsynchronousClient
     End Sub
     Sub watek1()
         isOpen = True
+        ' Kept across passes, so a line split between reads is completed by the next one.
+        Dim myCompleteMessage As New StringBuilder()
         Do
             If stream.CanRead = False Then Exit Do
             Dim myReadBuffer(1024) As Byte
-            ' Recreated on each outer pass, so text is kept only while DataAvailable stays true
-            ' between polls.
-            Dim myCompleteMessage As New StringBuilder()
             Dim numberOfBytesRead As Integer = 0
             Do
                 Try
@@ -70,33 +72,39 @@ Public Class AsynchronousClient
                             ' The 11 skips "XMLTEXT OK " and its space; "XMLTEXT OK Cam 1" + CRLF
                             ' gives the title "Cam 1".
                             Dim start As Integer = myCompleteMessage.ToString().IndexOf("XMLTEXT OK") + 11
-                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start)
+                            ' Searched from the space after "OK"; -1 means the line end is still to come.
+                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
+                            If lenght < 0 Then Exit Do
                             Dim nazwawej As String = myCompleteMessage.ToString().Substring(start, lenght - start)
                             f1.addlistbox2(nazwawej)
                             myCompleteMessage = myCompleteMessage.Remove(0, lenght)
                         Loop
-                        If myCompleteMessage.ToString().Contains("TALLY OK") Then
+                        Do While myCompleteMessage.ToString().Contains("TALLY OK")
                             ' One character per input in order: "0121" puts inputs 2 and 4 on air
                             ' and input 3 in preview.
                             Dim start As Integer = myCompleteMessage.ToString().IndexOf("TALLY OK") + 9
-                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start)
+                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
+                            If lenght < 0 Then Exit Do
                             Dim kamery As String = myCompleteMessage.ToString().Substring(start, lenght - start)
                             myCompleteMessage.Remove(0, lenght)
                             'powiadomienie o zmianach
                             If maxnrokien = 0 Then
                                 maxnrokien = kamery.Length
                                 f1.clearcombobox()
-                                For i = 0 To kamery.Length - 1
-                                    data = Encoding.UTF8.GetBytes("XMLTEXT vmix/inputs/input[" + (i + 1).ToString + "]/@title" + vbCrLf)
+                                SyncLock Me
+                                    For i = 0 To kamery.Length - 1
+                                        data = Encoding.UTF8.GetBytes("XMLTEXT vmix/inputs/input[" + (i + 1).ToString + "]/@title" + vbCrLf)
+                                        stream.Write(data, 0, data.Length)
+                                    Next
+                                    data = System.Text.Encoding.UTF8.GetBytes("SUBSCRIBE TALLY" + vbCrLf)
                                     stream.Write(data, 0, data.Length)
-                                Next
-                                data = System.Text.Encoding.UTF8.GetBytes("SUBSCRIBE TALLY" + vbCrLf)
-                                stream.Write(data, 0, data.Length)
+                                End SyncLock
                             Else
                                 ' zmiana stanu kamery
                                 Dim red As String = ""
                                 Dim green As String = ""
-                                For i = 0 To kamery.Length - 1
+                                ' Inputs without a title yet (added later, or not yet answered) are skipped.
+                                For i = 0 To Math.Min(kamery.Length, f1.ComboBox2.Items.Count) - 1
                                     If (CStr(kamery(i))) = "1" Then
                                         If red.Length > 0 Then
                                             red = red + ";"
@@ -123,9 +131,12 @@ Public Class AsynchronousClient
                                     f1.previewscenezero()
                                 End If
                             End If
-                        End If
+                        Loop
                         If myCompleteMessage.ToString().Contains("SUBSCRIBE OK TALLY") Then
                         End If
+                    ElseIf client.Client.Poll(0, SelectMode.SelectRead) AndAlso client.Available = 0 Then
+                        ' Readable with nothing to read: the server closed the connection.
+                        watekkoniec = True
                     End If
 
                 Catch ex As Exception

@@ -966,9 +966,19 @@ Public Class Form1
             Button5.Enabled = False
             Button10.Enabled = False
 
-            Dim ip As String = TextBox3.Text.Split(":")(0)
-            Dim port As String = TextBox3.Text.Split(":")(1)
-            vmix1 = New AsynchronousClient(ip, port)
+            Try
+                Dim ip As String = TextBox3.Text.Split(":")(0)
+                Dim port As String = TextBox3.Text.Split(":")(1)
+                vmix1 = New AsynchronousClient(ip, port)
+            Catch ex As Exception
+                Button4.Tag = "0"
+                Button4.Text = "Połącz"
+                Button2.Enabled = True
+                Button5.Enabled = True
+                Button10.Enabled = True
+
+                MessageBox.Show("Brak połączenia z VMIX")
+            End Try
 
         Else
 

@@ -1,3 +1,8 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+
 Public Class VmixTest
 
     <Fact>
@@ -22,16 +27,71 @@ Public Class VmixTest
 
             Polecenie(vmix, "program 1,2", "PGM:KAMERA000001;KAMERA000002;:x")
             Polecenie(vmix, "preview 2", "PRV:KAMERA000002;:x")
-            Polecenie(vmix, "preview 0", "PRV:00;")
+            Polecenie(vmix, "preview 0", "KAMERA000001;:x'); console.log('PGM');" & Environment.NewLine & "sendChatMessage('PRV:00;")
 
             f1.TabControl1.SelectedTab = f1.TabPage1
             f1.Button4.PerformClick()
             Assert.True(f1.Button2.Enabled)
+            Czekaj(Function() Wypisal().Contains("Klient rozłączony"))
             vmix.StandardInput.WriteLine("program 3")
             Czekaj(Function() False, 1)
             Assert.DoesNotContain("PGM::x", strona.ToString())
         Finally
             vmix.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A vMix of the test's own that splits its lines between reads, sends a tally longer than the
+    ''' titles and then closes the connection.
+    ''' </summary>
+    <Fact>
+    Sub Vmix_linie_podzielone_dluzszy_tally_i_zamkniecie_polaczenia()
+        Uruchom()
+        f1.TextBox3.Text = "127.0.0.1"
+        Assert.Equal({"Brak połączenia z VMIX"}, Okna(Sub() f1.Button4.PerformClick()))
+        Assert.True(f1.Button2.Enabled)
+
+        f1.aktualizacjalistbox1("KAMERA000001KAMERA000002")
+        f1.dodajrekord("INSERT INTO NodeList (IDP, NODE, NAME, SCENE) VALUES(1, 'KAMERA000001', 'K1', 'Kam1'), (1, 'KAMERA000002', 'K2', 'Kam2')")
+        Dim serwer As New TcpListener(IPAddress.Loopback, 8110)
+        serwer.Start()
+        Dim odczytPoZamknieciu As Integer = -1
+        Dim rozmowa = Task.Run(Sub()
+                                   Using polaczenie = serwer.AcceptTcpClient()
+                                       polaczenie.ReceiveTimeout = 5000
+                                       Dim czytnik As New StreamReader(polaczenie.GetStream())
+                                       Dim wyslij = Sub(tekst As String)
+                                                        Dim bajty = Encoding.UTF8.GetBytes(tekst)
+                                                        polaczenie.GetStream().Write(bajty, 0, bajty.Length)
+                                                        Threading.Thread.Sleep(300)
+                                                    End Sub
+                                       czytnik.ReadLine()
+                                       wyslij("TALLY OK 01")
+                                       wyslij("0" & vbCrLf)
+                                       For i = 1 To 4
+                                           czytnik.ReadLine()
+                                       Next
+                                       wyslij("XMLTEXT OK Kam1" & vbCrLf & "XMLTEXT OK Ka")
+                                       wyslij("m2" & vbCrLf & "XMLTEXT OK Kam3" & vbCrLf & "SUBSCRIBE OK TALLY" & vbCrLf)
+                                       wyslij("TALLY OK 1202" & vbCrLf)
+                                       polaczenie.Client.Shutdown(SocketShutdown.Send)
+                                       odczytPoZamknieciu = polaczenie.GetStream().Read(New Byte(9) {}, 0, 10)
+                                   End Using
+                               End Sub)
+        Try
+            f1.TextBox3.Text = "127.0.0.1:8110"
+            f1.Button4.PerformClick()
+            Czekaj(Function() rozmowa.IsCompleted, 15)
+            rozmowa.Wait()
+
+            Assert.Equal({"Kam1", "Kam2", "Kam3"}, f1.ComboBox2.Items.Cast(Of String)())
+            Czekaj(Function() strona.ToString().Contains("PRV:KAMERA000002;:x"))
+            Assert.Contains("sendChatMessage('PGM:KAMERA000001;:x')", strona.ToString())
+            Assert.Contains("sendChatMessage('PRV:KAMERA000002;:x')", strona.ToString())
+            Assert.Equal(0, odczytPoZamknieciu)
+        Finally
+            serwer.Stop()
         End Try
     End Sub
 
