@@ -910,7 +910,7 @@ Public Class Form1
 
     ''' <summary>
     ''' This runs on its own thread, so the one-second sleeps do not block the UI, and wiadomosc
-    ''' marshals the script call. Three passes of two sends take about six seconds.
+    ''' marshals the script call. Three passes of an on and an off send take about six seconds.
     ''' </summary>
     Public Sub testdiod_watek(node As String)
         For j = 0 To 2
@@ -925,10 +925,10 @@ Public Class Form1
             If Not _serialPort Is Nothing Then
                 If (_serialPort.IsOpen) Then
 
-                    _serialPort.WriteLine("PGM:" & node & ";:x")
+                    _serialPort.WriteLine("PGM:" & node & ";:X")
                 End If
             End If
-            wiadomosc("sendChatMessage('PGM:" & System.Web.HttpUtility.JavaScriptStringEncode(node) & ";:x');")
+            wiadomosc("sendChatMessage('PGM:" & System.Web.HttpUtility.JavaScriptStringEncode(node) & ";:X');")
             Threading.Thread.Sleep(1000)
         Next
 

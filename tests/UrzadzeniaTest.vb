@@ -98,13 +98,14 @@ Public Class UrzadzeniaTest
         Dim poczatek = DateTime.Now
 
         f1.TestDiodToolStripMenuItem.PerformClick()
-        Czekaj(Function() Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:x'").Count = 6)
-        Assert.Equal(6, Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:x'").Count)
+        Czekaj(Function() Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:X'").Count = 3)
+        Assert.Equal(3, Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:x'").Count)
+        Assert.Equal(3, Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:X'").Count)
         Assert.InRange((DateTime.Now - poczatek).TotalSeconds, 4.5, 8)
 
         f1.PGMOFFToolStripMenuItem.PerformClick()
         f1.PRVOFFToolStripMenuItem.PerformClick()
-        Assert.Contains("sendChatMessage('PGM:STACJA000001;:X')", strona.ToString())
+        Assert.Equal(4, Regex.Matches(strona.ToString(), "'PGM:STACJA000001;:X'").Count)
         Assert.Contains("sendChatMessage('PRV:STACJA000001;:X')", strona.ToString())
         f1.RemoveDevice1.PerformClick()
         Assert.Equal({"STACJA000002"}, Lista())
