@@ -73,20 +73,20 @@ Public Class AsynchronousClient
                             ' gives the title "Cam 1".
                             Dim start As Integer = myCompleteMessage.ToString().IndexOf("XMLTEXT OK") + 11
                             ' Searched from the space after "OK"; -1 means the line end is still to come.
-                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
-                            If lenght < 0 Then Exit Do
-                            Dim nazwawej As String = myCompleteMessage.ToString().Substring(start, lenght - start)
-                            f1.addlistbox2(nazwawej)
-                            myCompleteMessage = myCompleteMessage.Remove(0, lenght)
+                            Dim koniec As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
+                            If koniec < 0 Then Exit Do
+                            Dim nazwawej As String = myCompleteMessage.ToString().Substring(start, koniec - start)
+                            f1.addcombobox(nazwawej)
+                            myCompleteMessage = myCompleteMessage.Remove(0, koniec)
                         Loop
                         Do While myCompleteMessage.ToString().Contains("TALLY OK")
                             ' One character per input in order: "0121" puts inputs 2 and 4 on air
                             ' and input 3 in preview.
                             Dim start As Integer = myCompleteMessage.ToString().IndexOf("TALLY OK") + 9
-                            Dim lenght As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
-                            If lenght < 0 Then Exit Do
-                            Dim kamery As String = myCompleteMessage.ToString().Substring(start, lenght - start)
-                            myCompleteMessage.Remove(0, lenght)
+                            Dim koniec As Integer = myCompleteMessage.ToString().IndexOf(vbCrLf, start - 1)
+                            If koniec < 0 Then Exit Do
+                            Dim kamery As String = myCompleteMessage.ToString().Substring(start, koniec - start)
+                            myCompleteMessage.Remove(0, koniec)
                             'powiadomienie o zmianach
                             If maxnrokien = 0 Then
                                 maxnrokien = kamery.Length

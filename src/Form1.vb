@@ -370,14 +370,14 @@ Public Class Form1
                 ' back into a number, so it matches rows inserted with an unquoted IDP by
                 ' Button3_Click.
                 Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", item.ToString)})
-                Dim garvevanname As String = item
+                Dim nazwaurzadzenia As String = item
 
                 If (dataTable IsNot Nothing) Then
                     Using dataTable
                         ' When several rows match, the last row's name wins. With no row, the raw
                         ' device id is shown.
                         For Each row In dataTable.Rows
-                            garvevanname = row(2)
+                            nazwaurzadzenia = row(2)
                         Next
                     End Using
                 End If
@@ -391,7 +391,7 @@ Public Class Form1
                     End If
                 Next
                 If jestnodeonliscie = False Then
-                    ListBox1.Items.Add(New node(garvevanname, item, 0))
+                    ListBox1.Items.Add(New node(nazwaurzadzenia, item, 0))
                 End If
             Next
 
@@ -404,12 +404,12 @@ Public Class Form1
         ' It is reached from the WebView2 message handler, which runs on the UI thread.
         If Not ListBox1.InvokeRequired Then
             Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", ciag)})
-            Dim garvevanname As String = ciag1
+            Dim nazwaurzadzenia As String = ciag1
 
             If (dataTable IsNot Nothing) Then
                 Using dataTable
                     For Each row In dataTable.Rows
-                        garvevanname = row(2)
+                        nazwaurzadzenia = row(2)
                     Next
                 End Using
             End If
@@ -426,7 +426,7 @@ Public Class Form1
             If jestnodeonliscie = False Then
                 ' Type 1 marks a browser-joined device, and type 0 marks a serial station. The
                 ' "usunwszystkie" message removes only type 1 entries.
-                ListBox1.Items.Add(New node(garvevanname, ciag, 1))
+                ListBox1.Items.Add(New node(nazwaurzadzenia, ciag, 1))
             End If
 
         End If
@@ -538,11 +538,11 @@ Public Class Form1
 
         End If
     End Sub
-    Public Delegate Sub addlistbox2_delegate(ciag As String)
+    Public Delegate Sub addcombobox_delegate(ciag As String)
 
-    Public Sub addlistbox2(ciag As String)
+    Public Sub addcombobox(ciag As String)
         If ComboBox2.InvokeRequired Then
-            ComboBox2.Invoke(New addlistbox2_delegate(AddressOf addlistbox2), ciag)
+            ComboBox2.Invoke(New addcombobox_delegate(AddressOf addcombobox), ciag)
         Else
 
             ComboBox2.Items.Add(ciag)
@@ -870,9 +870,9 @@ Public Class Form1
             If (dataTable IsNot Nothing) Then
                 Using dataTable
                     For Each row In dataTable.Rows
-                        Dim garvevanname As String = row(2)
+                        Dim nazwaurzadzenia As String = row(2)
                         Dim scena As String = row(3)
-                        TextBox1.Text = garvevanname
+                        TextBox1.Text = nazwaurzadzenia
                         ' A scene that is not among ComboBox2's items leaves the selection empty,
                         ' as cleared above.
                         ComboBox2.SelectedItem = scena
@@ -897,9 +897,9 @@ Public Class Form1
             If (dataTable IsNot Nothing) Then
                 Using dataTable
                     For Each row In dataTable.Rows
-                        Dim garvevanname As String = row(2)
+                        Dim nazwaurzadzenia As String = row(2)
                         Dim scena As String = row(3)
-                        TextBox1.Text = garvevanname
+                        TextBox1.Text = nazwaurzadzenia
                         ComboBox2.SelectedItem = scena
                     Next
                 End Using
@@ -1221,10 +1221,10 @@ Public Class Form1
             Array.Copy(temp, 0, hash, 15, 16)
             AES.Key = hash
             AES.Mode = CipherMode.ECB
-            Dim DESEncrypter As ICryptoTransform = AES.CreateEncryptor
+            Dim AESEncrypter As ICryptoTransform = AES.CreateEncryptor
             ' Input is encoded as ASCII, so characters outside it become "?".
             Dim Buffer As Byte() = ASCIIEncoding.ASCII.GetBytes(input)
-            Encrypted = Convert.ToBase64String(DESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
+            Encrypted = Convert.ToBase64String(AESEncrypter.TransformFinalBlock(Buffer, 0, Buffer.Length))
         Catch ex As Exception
 
         End Try

@@ -47,8 +47,8 @@ Public Class UrzadzeniaTest
     Sub Nazwa_i_scena_urzadzenia()
         Uruchom()
         f1.TabControl1.SelectedTab = f1.TabPage2
-        f1.addlistbox2("A")
-        f1.addlistbox2("B")
+        f1.addcombobox("A")
+        f1.addcombobox("B")
         f1.aktualizacjalistbox1("STACJA000001STACJA000002")
         Dim zapisz = Function() Okna(Sub() f1.Button3.PerformClick())
 
