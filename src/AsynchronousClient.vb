@@ -105,7 +105,7 @@ Public Class AsynchronousClient
                                 Dim green As String = ""
                                 ' Inputs without a title yet (added later, or not yet answered) are skipped.
                                 For i = 0 To Math.Min(kamery.Length, f1.ComboBox2.Items.Count) - 1
-                                    If (CStr(kamery(i))) = "1" Then
+                                    If kamery(i) = "1" Then
                                         If red.Length > 0 Then
                                             red = red + ";"
                                         End If
@@ -113,7 +113,7 @@ Public Class AsynchronousClient
                                         ' arrive in request order.
                                         red = red + f1.ComboBox2.Items(i).ToString
                                     End If
-                                    If (CStr(kamery(i))) = "2" Then
+                                    If kamery(i) = "2" Then
                                         If green.Length > 0 Then
                                             green = green + ";"
                                         End If

@@ -369,7 +369,7 @@ Public Class Form1
                 ' IDP is compared with a quoted number. The column's INTEGER affinity turns it
                 ' back into a number, so it matches rows inserted with an unquoted IDP by
                 ' Button3_Click.
-                Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", item.ToString)})
+                Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", item)})
                 Dim nazwaurzadzenia As String = item
 
                 If (dataTable IsNot Nothing) Then
@@ -761,7 +761,6 @@ Public Class Form1
 
     Public Sub MessageReceivedHandler(s As Object, e As MessageReceivedEventArgs)
         Try
-            Dim obj As New Example()
             Dim javaScriptSerializer As New JavaScriptSerializer()
             Dim jo As Object = javaScriptSerializer.Deserialize(Of String)(e.Message)
             For Each j In jo
@@ -838,8 +837,8 @@ Public Class Form1
             If TextBox1.Text.Length > 3 Then
                 If Not ComboBox2.SelectedIndex < 0 Then
                     ' Delete then insert keeps at most one row per device and profile.
-                    dodajrekord("DELETE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", DirectCast(ListBox1.SelectedItem, node).Category().ToString)})
-                    dodajrekord("INSERT INTO NodeList (IDP, NODE, NAME, SCENE) VALUES(" & profilID.ToString & ",@node,@name,@scene)", {New SqliteParameter("@node", DirectCast(ListBox1.SelectedItem, node).Category().ToString), New SqliteParameter("@name", TextBox1.Text), New SqliteParameter("@scene", ComboBox2.SelectedItem.ToString)})
+                    dodajrekord("DELETE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", DirectCast(ListBox1.SelectedItem, node).Category())})
+                    dodajrekord("INSERT INTO NodeList (IDP, NODE, NAME, SCENE) VALUES(" & profilID.ToString & ",@node,@name,@scene)", {New SqliteParameter("@node", DirectCast(ListBox1.SelectedItem, node).Category()), New SqliteParameter("@name", TextBox1.Text), New SqliteParameter("@scene", ComboBox2.SelectedItem.ToString)})
                 Else
                     MessageBox.Show("Proszę wybrać scenę / input", "Tally System Manager")
                 End If
@@ -857,9 +856,7 @@ Public Class Form1
         If Not ListBox1.SelectedIndex < 0 Then
             Dim node = ""
 
-            If (node = "") Then
-                node = DirectCast(ListBox1.SelectedItem, node).Category()
-            End If
+            node = DirectCast(ListBox1.SelectedItem, node).Category()
 
 
             Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", node)})
@@ -888,7 +885,7 @@ Public Class Form1
 
             node = DirectCast(ListBox1.SelectedItem, node).Category()
 
-            Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", node.ToString)})
+            Dim dataTable As DataTable = pobierzquery("SELECT ID,IDP,NAME,SCENE FROM NodeList WHERE IDP='" & profilID.ToString & "' AND NODE=@node", {New SqliteParameter("@node", node)})
 
             TextBox1.Text = ListBox1.SelectedItem.ToString
             ' Cleared first so a device with no stored row shows no scene.

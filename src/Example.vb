@@ -1,2 +1,0 @@
-Public Class Example
-End Class
